@@ -1,0 +1,3 @@
+Public Class ScanWorkflow
+
+End Class
