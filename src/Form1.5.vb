@@ -323,7 +323,7 @@ Partial Public Class Form1
                 Next
 
                 ' Encoding.UTF8 writes a byte order mark at the start of the file.
-                IO.File.WriteAllText(exportFilePath, sb.ToString(), Text.Encoding.UTF8)
+                IO.File.WriteAllText(exportFilePath, sb.ToString(), System.Text.Encoding.UTF8)
             End If
 
             Dim savedFileName As String = IO.Path.GetFileName(exportFilePath)

@@ -92,10 +92,10 @@ Partial Public Class Form1
         "Lizenzlimit", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
-        Dim pdfItems = items.Where(Function(i) i.IsPdfPage).ToList()
+        Dim pdfItems = items.Where(Function(i) i.IsPdf).ToList()
         ' Only PDF units are counted here. Page 1 is counted apart from every later page.
-        Dim pagesPage1 = pdfItems.Count(Function(i) i.PageIndex = 1)
-        Dim pagesOthers = pdfItems.Count(Function(i) i.PageIndex > 1)
+        Dim pagesPage1 = pdfItems.Where(Function(i) i.SelectedPageIndex = 0).Count()
+        Dim pagesOthers = pdfItems.Where(Function(i) i.SelectedPageIndex > 0).Count()
         AppendLog("Einheiten gesamt nach Lizenzprüfung: " & items.Count.ToString())
         AppendLog("PDF-Einheiten gesamt: " & pdfItems.Count.ToString())
         AppendLog("PDF-Einheiten Seite 1: " & pagesPage1.ToString())
@@ -137,7 +137,7 @@ Partial Public Class Form1
             ' The OCR work runs on the thread pool. The Await resumes on the UI thread, so the
             ' grid and label updates below run there. Cancelling through scanCts surfaces as the
             ' OperationCanceledException caught below.
-            Await Task.Run(Function() ProcessCollectedItemsAsync(items, tessDataFolder, scanCts.Token, progress))
+            Await Task.Run(Function() ProcessItemsInBackground(items, tessDataFolder, progress, scanCts.Token))
 
             LoadTempResultsIntoGrid()
 
