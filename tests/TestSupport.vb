@@ -1,0 +1,103 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the main window as the program does and reaches its private members, so that the tests
+''' run through the program's own code.
+''' </summary>
+Module TestSupport
+
+    Public ReadOnly Property Settings As Global.MultiFieldOCR2CSV_2026.My.MySettings
+        Get
+            Return Global.MultiFieldOCR2CSV_2026.My.MySettings.Default
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Clears the profiles, the cached results and the settings of earlier runs, then creates Form1
+    ''' and shows it, which raises its Load event.
+    ''' </summary>
+    Public Function StartMainWindow() As Form1
+        For Each folder In {"Profiles", "runtime_data"}
+            Dim fullPath = Path.Combine(Application.StartupPath, folder)
+            If Directory.Exists(fullPath) Then Directory.Delete(fullPath, True)
+        Next
+        Settings.Reset()
+        Settings.last_txtFolder_path = NewTempFolder()
+        LicenseManager.LoadLicense()
+        Dim form As New Form1()
+        form.Show()
+        Return form
+    End Function
+
+    ''' <summary>
+    ''' Runs the action and answers each modal dialog that opens meanwhile, in order: an answer is a
+    ''' DialogResult, or a Func(Of Form, DialogResult) that works the dialog first. Returns the
+    ''' message (or title) each dialog showed.
+    ''' </summary>
+    Public Function AnswerDialogs(action As Action, ParamArray answers As Object()) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim pending As New Queue(Of Object)(answers)
+        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Using timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick,
+                Sub()
+                    For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso Not known.Contains(f)).ToList()
+                        known.Add(dialog)
+                        Dim message = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                        shown.Add(If(message IsNot Nothing, CStr(message.GetValue(dialog)), dialog.Text))
+                        Dim answer = If(pending.Count > 0, pending.Dequeue(), DialogResult.OK)
+                        Dim handler = TryCast(answer, Func(Of Form, DialogResult))
+                        dialog.DialogResult = If(handler IsNot Nothing, handler(dialog), CType(answer, DialogResult))
+                    Next
+                End Sub
+            timer.Start()
+            action()
+        End Using
+        Return shown
+    End Function
+
+    Public Function CallPrivate(target As Object, name As String, ParamArray args As Object()) As Object
+        Dim method = target.GetType().GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).
+            First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length)
+        Try
+            Return method.Invoke(target, args)
+        Catch ex As TargetInvocationException
+            Throw ex.InnerException
+        End Try
+    End Function
+
+    Public Function GetPrivate(target As Object, name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(target)
+    End Function
+
+    Public Sub SetPrivate(target As Object, name As String, value As Object)
+        target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(target, value)
+    End Sub
+
+    Public Function NewTempFolder() As String
+        Dim folder = Path.Combine(Path.GetTempPath(), "ocr2csv_test_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>The folder holding deu.traineddata, as a user picks it in the settings.</summary>
+    Public Function TessDataFolder() As String
+        Return Directory.GetFiles("/usr/share/tesseract-ocr", "deu.traineddata", SearchOption.AllDirectories).
+            Select(Function(f) Path.GetDirectoryName(f)).First()
+    End Function
+
+    ''' <summary>A white A4 page at 300 dpi with each text written inside its rectangle.</summary>
+    Public Function MakePage(texts As Dictionary(Of Rectangle, String)) As Bitmap
+        Dim page As New Bitmap(2480, 3508)
+        Using g = Graphics.FromImage(page), font As New Font("DejaVu Sans", 26, FontStyle.Regular, GraphicsUnit.Pixel)
+            g.Clear(Color.White)
+            For Each kvp In texts
+                g.DrawString(kvp.Value, font, Brushes.Black, New RectangleF(kvp.Key.X + 6, kvp.Key.Y + 10, kvp.Key.Width, kvp.Key.Height))
+            Next
+        End Using
+        Return page
+    End Function
+
+End Module
