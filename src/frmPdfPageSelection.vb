@@ -35,8 +35,6 @@ Public Class frmPdfPageSelection
     End Sub
 
     Public Function GetProcessingItems() As List(Of ProcessingItem)
-        Dim result As New List(Of ProcessingItem)()
-
         For Each row As DataGridViewRow In dgvPdfItems.Rows
             If row.IsNewRow Then Continue For
 
@@ -46,13 +44,11 @@ Public Class frmPdfPageSelection
             ' An empty cell gives an empty string here, which ExpandItems treats as page 1.
             Dim selectionText As String = Convert.ToString(row.Cells("colSelection").Value).Trim()
             item.PageSelectionText = selectionText
-
-            result.Add(item)
         Next
 
-        ' Only rows shown in the grid are returned. Because FillGrid adds PDFs only, non-PDF items
-        ' passed to LoadItems are not part of the result.
-        Return ExpandItems(result)
+        ' The grid rows hold the same objects as _items. Non-PDF items, which FillGrid does not
+        ' show, are returned unchanged in their original order.
+        Return ExpandItems(_items)
     End Function
 
     Private Function ExpandItems(items As List(Of ProcessingItem)) As List(Of ProcessingItem)
