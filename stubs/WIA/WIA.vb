@@ -69,7 +69,7 @@ Namespace WIA
                 Where(Function(f) {".jpg", ".jpeg", ".png", ".bmp", ".tif", ".tiff"}.Contains(Path.GetExtension(f).ToLowerInvariant())).
                 OrderBy(Function(f) f, StringComparer.Ordinal))
             Properties = New Properties({New [Property](DOCUMENT_HANDLING_SELECT, "Document Handling Select", 1),
-                                         New [Property](DOCUMENT_HANDLING_STATUS, "Document Handling Status", Function() If(pages.Count > 0, FEED_READY, 0))})
+                                         New [Property](DOCUMENT_HANDLING_STATUS, "Document Handling Status", New Func(Of Object)(Function() If(pages.Count > 0, FEED_READY, 0)))})
             Items = New Items(New Item(Me))
         End Sub
 

@@ -1,0 +1,75 @@
+Public Class ScanTests
+
+    Private Shared Function ScannerFolderWithPages(count As Integer) As String
+        Dim folder = NewTempFolder()
+        For i = 1 To count
+            Using page = MakePage(New Dictionary(Of Rectangle, String) From {{New Rectangle(100, 100, 400, 60), "Seite " & i}})
+                page.Save(Path.Combine(folder, $"seite{i}.png"), Imaging.ImageFormat.Png)
+            End Using
+        Next
+        Return folder
+    End Function
+
+    <Fact>
+    Public Sub Scan_writes_the_fed_pages_up_to_the_page_limit()
+        Environment.SetEnvironmentVariable("WIA_STANDIN_FOLDER", ScannerFolderWithPages(3))
+        Try
+            Using dialog As New frmScanSettings()
+                dialog.Show()
+                Assert.Equal(1, dialog.cmbScanner.Items.Count)
+                Dim request = dialog.GetRequest()
+                request.OutputFolder = Path.Combine(NewTempFolder(), "scans")
+                request.MaxPages = 2
+
+                Dim result = New WiaScanService().Scan(request)
+
+                Assert.True(result.Success, result.Message)
+                Assert.Equal(2, result.Files.Count)
+                Assert.All(result.Files, Sub(f) Assert.True(File.Exists(f) AndAlso f.EndsWith("_00" & (result.Files.IndexOf(f) + 1) & ".jpg")))
+                Using first = Image.FromFile(result.Files(0))
+                    Assert.True(first.RawFormat.Equals(Imaging.ImageFormat.Jpeg))
+                End Using
+
+                request.UseAdf = False
+                Assert.Single(New WiaScanService().Scan(request).Files)
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("WIA_STANDIN_FOLDER", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Without_a_scanner_the_dialog_refuses_and_the_scan_fails_with_a_message()
+        Using dialog As New frmScanSettings()
+            dialog.Show()
+            Assert.Empty(dialog.cmbScanner.Items)
+            Assert.Equal({"Bitte einen Scanner auswählen."}, AnswerDialogs(Sub() dialog.btnOK.PerformClick()))
+
+            Dim result = New WiaScanService().Scan(New ScanRequest With {.DeviceId = "standin:/nirgends", .OutputFolder = NewTempFolder()})
+
+            Assert.False(result.Success)
+            Assert.Equal("Es wurde kein Scanner gefunden.", result.Message)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub An_empty_feeder_gives_no_files_and_a_message()
+        Environment.SetEnvironmentVariable("WIA_STANDIN_FOLDER", ScannerFolderWithPages(0))
+        Try
+            Using dialog As New frmScanSettings()
+                dialog.Show()
+                Dim request = dialog.GetRequest()
+                request.OutputFolder = NewTempFolder()
+
+                Dim result = New WiaScanService().Scan(request)
+
+                Assert.False(result.Success)
+                Assert.Empty(result.Files)
+                Assert.Contains("keine Seite", result.Message)
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("WIA_STANDIN_FOLDER", Nothing)
+        End Try
+    End Sub
+
+End Class
