@@ -58,6 +58,20 @@ Module TestSupport
         Return shown
     End Function
 
+    ''' <summary>
+    ''' Fills the grid as a recognition run does: the rows go to the cached result file, which is
+    ''' then loaded into the grid.
+    ''' </summary>
+    Public Sub LoadResults(form As Form1, ParamArray rows As Object()())
+        SetPrivate(form, "resultsTable", CallPrivate(form, "CreateResultsTable"))
+        CallPrivate(form, "InitializeTempResultFile")
+        CallPrivate(form, "WriteTempResultHeader")
+        For Each row In rows
+            CallPrivate(form, "AppendTempResultRow", New Object() {row})
+        Next
+        CallPrivate(form, "LoadTempResultsIntoGrid")
+    End Sub
+
     Public Function CallPrivate(target As Object, name As String, ParamArray args As Object()) As Object
         Dim method = target.GetType().GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).
             First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length)
