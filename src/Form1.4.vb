@@ -437,8 +437,8 @@ Partial Public Class Form1
             Next
         End If
 
-        ' With no usable selection, all rows of resultsTable are exported. It must not be Nothing.
-        If result.Count > 0 Then
+        ' With no usable selection, all rows of resultsTable are exported; without a table, none.
+        If result.Count > 0 OrElse resultsTable Is Nothing Then
             Return result
         End If
 
