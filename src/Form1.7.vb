@@ -344,6 +344,7 @@ Partial Public Class Form1
                 RefreshProfilesList()
 
                 Me.cmbProfiles.Text = frm.SelectedProfileName
+                LoadSelectedProfileFromCombo()
 
             End If
 

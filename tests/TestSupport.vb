@@ -72,6 +72,34 @@ Module TestSupport
         CallPrivate(form, "LoadTempResultsIntoGrid")
     End Sub
 
+    ''' <summary>An answer for AnswerDialogs: types the text into an InputBox and confirms it.</summary>
+    Public Function TypeInput(text As String) As Func(Of Form, DialogResult)
+        Return Function(dialog)
+                   dialog.Controls.OfType(Of TextBox)().Single().Text = text
+                   Return DialogResult.OK
+               End Function
+    End Function
+
+    ''' <summary>An answer for AnswerDialogs: picks the files in an open or save dialog.</summary>
+    Public Function ChooseFiles(ParamArray paths As String()) As Func(Of Form, DialogResult)
+        Return Function(dialog)
+                   Dim nameLabel = dialog.Controls.OfType(Of Label)().First(Function(l) l.Text = "File name:")
+                   Dim nameBox = dialog.Controls.OfType(Of ComboBox)().OrderBy(Function(c) Math.Abs(c.Top - nameLabel.Top)).First()
+                   nameBox.Text = If(paths.Length = 1, paths(0), String.Join(" ", paths.Select(Function(p) """" & p & """")))
+                   dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+                   Return DialogResult.OK
+               End Function
+    End Function
+
+    ''' <summary>An answer for AnswerDialogs: picks the folder in a folder dialog.</summary>
+    Public Function ChooseFolder(folder As String) As Func(Of Form, DialogResult)
+        Return Function(dialog)
+                   Dim owner = CType(dialog.GetType().GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dialog), FolderBrowserDialog)
+                   owner.SelectedPath = folder
+                   Return DialogResult.OK
+               End Function
+    End Function
+
     Public Function CallPrivate(target As Object, name As String, ParamArray args As Object()) As Object
         Dim method = target.GetType().GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).
             First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length)
