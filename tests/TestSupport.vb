@@ -23,7 +23,9 @@ Module TestSupport
             Dim fullPath = Path.Combine(Application.StartupPath, folder)
             If Directory.Exists(fullPath) Then Directory.Delete(fullPath, True)
         Next
-        Settings.Reset()
+        For Each setting As Configuration.SettingsProperty In Settings.Properties
+            Settings(setting.Name) = ComponentModel.TypeDescriptor.GetConverter(setting.PropertyType).ConvertFromInvariantString(CStr(setting.DefaultValue))
+        Next
         Settings.last_txtFolder_path = NewTempFolder()
         LicenseManager.LoadLicense()
         Dim form As New Form1()
@@ -49,7 +51,13 @@ Module TestSupport
                         shown.Add(If(message IsNot Nothing, CStr(message.GetValue(dialog)), dialog.Text))
                         Dim answer = If(pending.Count > 0, pending.Dequeue(), DialogResult.OK)
                         Dim handler = TryCast(answer, Func(Of Form, DialogResult))
-                        dialog.DialogResult = If(handler IsNot Nothing, handler(dialog), CType(answer, DialogResult))
+                        If handler Is Nothing Then
+                            dialog.DialogResult = CType(answer, DialogResult)
+                        Else
+                            ' Run from the dialog's own message loop, so that dialogs the handler
+                            ' opens are answered by later ticks.
+                            dialog.BeginInvoke(New Action(Sub() dialog.DialogResult = handler(dialog)))
+                        End If
                     Next
                 End Sub
             timer.Start()
