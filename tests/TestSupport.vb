@@ -15,8 +15,9 @@ Module TestSupport
     End Property
 
     ''' <summary>
-    ''' Clears the profiles, the cached results and the settings of earlier runs, then creates Form1
-    ''' and shows it, which raises its Load event.
+    ''' Clears the profiles, the cached results and the settings of earlier runs, then creates the
+    ''' main window as the program does (the default instance of Form1) and shows it, which raises
+    ''' its Load event.
     ''' </summary>
     Public Function StartMainWindow() As Form1
         For Each folder In {"Profiles", "runtime_data"}
@@ -28,7 +29,7 @@ Module TestSupport
         Next
         Settings.last_txtFolder_path = NewTempFolder()
         LicenseManager.LoadLicense()
-        Dim form As New Form1()
+        Dim form = Global.MultiFieldOCR2CSV_2026.My.MyProject.Forms.Form1
         form.Show()
         Return form
     End Function
