@@ -1,35 +1,70 @@
-Imports System.Threading
-
 Public Class OcrRunTests
 
-    <Fact>
-    Public Sub Recognition_reads_the_default_fields_from_a_page()
-        Using form = StartMainWindow()
-            Dim folder = NewTempFolder()
+    Private Shared Function FolderWithPages(ParamArray plates As String()) As String
+        Dim folder = NewTempFolder()
+        For i = 0 To plates.Length - 1
             Using page = MakePage(New Dictionary(Of Rectangle, String) From {
-                {New Rectangle(1035, 500, 255, 55), "AB12345678"},
-                {New Rectangle(430, 418, 250, 58), "M   AB   1234"},
+                {New Rectangle(1035, 500, 255, 55), "AB1234567" & i},
+                {New Rectangle(430, 418, 250, 58), plates(i)},
                 {New Rectangle(245, 1170, 430, 60), "Anna Schmidt"}})
-                page.Save(Path.Combine(folder, "seite.png"), Imaging.ImageFormat.Png)
+                page.Save(Path.Combine(folder, $"seite{i}.png"), Imaging.ImageFormat.Png)
             End Using
+        Next
+        Return folder
+    End Function
 
-            Dim files = CallPrivate(form, "GetSupportedFiles", folder, False)
-            Dim items = CallPrivate(form, "ExpandProcessingItemsDefault", CallPrivate(form, "BuildInitialProcessingItems", files, folder))
-            Dim rows = CType(CallPrivate(form, "ProcessItemsInBackground", items, TessDataFolder(), New Progress(Of ScanProgressInfo)(), CancellationToken.None), List(Of Object()))
+    <Fact>
+    Public Sub Recognition_reads_the_fields_of_each_page_into_grid_log_and_result_file()
+        Using form = StartMainWindow()
+            Dim folder = FolderWithPages("M   AB   1234")
+            Dim exportFolder = NewTempFolder()
+            Settings.TesseractPath = TessDataFolder()
+            form.txtFolder.Text = folder
+            form.txtCSV_export_Folder.Text = exportFolder
+            form.chkSmartOcrRetry.Checked = True
+            form.chkSaveFieldImages.Checked = True
+            form.TabellariasToolStripMenuItem.PerformClick()
 
-            Assert.Single(rows)
-            Assert.Equal(New Object() {1, "seite.png", Path.Combine(folder, "seite.png"), "AB12345678", "M AB 1234", "Anna", "Schmidt", ""}, rows(0))
+            Dim shown = AnswerDialogs(Sub() form.btnStart.PerformClick(), DialogResult.OK)
+
+            Assert.Equal({"Erkennung abgeschlossen: 1 Einträge"}, shown)
+            Dim row = CType(GetPrivate(form, "resultsTable"), DataTable).Rows(0).ItemArray
+            Assert.Equal(New Object() {"1", "seite0.png", Path.Combine(folder, "seite0.png"), "AB12345670", "M AB 1234", "Anna", "Schmidt", ""}, row)
+            Assert.True(form.DataGridView1.Columns("__RowId").Visible)
+            Assert.False(form.DataGridView1.Columns("__FileName").Visible)
+            Dim runtimeData = Path.Combine(Application.StartupPath, "runtime_data")
+            Assert.Equal(2, File.ReadAllLines(Path.Combine(runtimeData, "last_run_results.csv")).Length)
+            Dim log = File.ReadAllText(Path.Combine(runtimeData, "last_run_log.txt"))
+            Assert.Contains("SmartOCR Final | Feld='Kennzeichen'", log)
+            Assert.Contains("Verarbeitung abgeschlossen", log)
+            Assert.Contains("SmartOCR Final | Feld='Kennzeichen'", form.txtLog.Text)
+            Assert.True(File.Exists(Path.Combine(exportFolder, "_feldausschnitte", "seite0", "02__Kennzeichen__plate.png")))
+            Assert.NotNull(CType(GetPrivate(form, "previewBoxes"), Dictionary(Of String, PictureBox))("Kennzeichen").Image)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_running_recognition_can_be_cancelled()
+        Using form = StartMainWindow()
+            Settings.TesseractPath = TessDataFolder()
+            form.txtFolder.Text = FolderWithPages("M AB 1", "M AB 2", "M AB 3")
+
+            Dim shown = AnswerDialogs(Sub()
+                                          form.btnStart.PerformClick()
+                                          form.btnCancelScan.PerformClick()
+                                      End Sub, DialogResult.Yes, DialogResult.OK)
+
+            Assert.Equal("Die Verarbeitung wurde abgebrochen.", shown(1))
+            Assert.True(form.btnStart.Enabled)
+            Assert.Contains("Abbruch angefordert", File.ReadAllText(Path.Combine(Application.StartupPath, "runtime_data", "last_run_log.txt")))
+            Assert.True(File.ReadAllLines(Path.Combine(Application.StartupPath, "runtime_data", "last_run_results.csv")).Length < 4)
         End Using
     End Sub
 
     <Fact>
     Public Sub Recognition_refuses_a_tesseract_folder_without_german_data()
         Using form = StartMainWindow()
-            Dim folder = NewTempFolder()
-            Using page = MakePage(New Dictionary(Of Rectangle, String))
-                page.Save(Path.Combine(folder, "seite.png"), Imaging.ImageFormat.Png)
-            End Using
-            form.txtFolder.Text = folder
+            form.txtFolder.Text = FolderWithPages("M AB 1")
             Settings.TesseractPath = NewTempFolder()
 
             Dim shown = AnswerDialogs(Sub() form.btnStart.PerformClick())

@@ -63,6 +63,13 @@ Module TestSupport
                 End Sub
             timer.Start()
             action()
+            ' Work that goes on after the action returns (an awaited run) is waited for until every
+            ' answer is used.
+            Dim deadline = DateTime.Now.AddSeconds(120)
+            While pending.Count > 0 AndAlso DateTime.Now < deadline
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+            End While
         End Using
         Return shown
     End Function
