@@ -11,6 +11,33 @@ Public Class ScanTests
     End Function
 
     <Fact>
+    Public Sub Direct_scan_reads_the_scanned_pages_into_the_grid()
+        Environment.SetEnvironmentVariable("WIA_STANDIN_FOLDER", ScannerFolderWithPages(2))
+        Try
+            Using form = StartMainWindow()
+                Settings.TesseractPath = TessDataFolder()
+                Dim output = NewTempFolder()
+                Dim confirm As Func(Of Form, DialogResult) =
+                    Function(dialog)
+                        Dim scanDialog = CType(dialog, frmScanSettings)
+                        scanDialog.txtScanOutputFolder.Text = output
+                        scanDialog.btnOK.PerformClick()
+                        Return DialogResult.OK
+                    End Function
+
+                Dim shown = AnswerDialogs(Sub() form.btnScan.PerformClick(), confirm, DialogResult.OK)
+
+                Assert.Equal("Erkennung abgeschlossen: 2 Einträge", shown(1))
+                Assert.Equal(2, Directory.GetFiles(output, "*.jpg").Length)
+                Assert.Equal(output, form.txtFolder.Text)
+                Assert.Equal(2, CType(GetPrivate(form, "resultsTable"), DataTable).Rows.Count)
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("WIA_STANDIN_FOLDER", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Scan_writes_the_fed_pages_up_to_the_page_limit()
         Environment.SetEnvironmentVariable("WIA_STANDIN_FOLDER", ScannerFolderWithPages(3))
         Try
