@@ -49,4 +49,20 @@ Public Class PdfTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub A_file_that_is_no_pdf_gives_an_error_row()
+        Using form = StartMainWindow()
+            Dim fake = Path.Combine(NewTempFolder(), "kaputt.pdf")
+            File.WriteAllText(fake, "kein PDF")
+
+            Assert.Equal(0, Module1.GetPdfPageCountSafe(fake))
+            Assert.Null(Module1.LoadImage(fake, 0))
+            Dim items = CallPrivate(form, "ExpandProcessingItemsDefault", CallPrivate(form, "BuildInitialProcessingItems", New List(Of String) From {fake}, ""))
+            Dim rows = CType(CallPrivate(form, "ProcessItemsInBackground", items, TessDataFolder(), New Progress(Of ScanProgressInfo)(), Threading.CancellationToken.None), List(Of Object()))
+
+            Assert.Equal(New Object() {1, "kaputt.pdf [Seite 1]", fake, "", "", "", "", ""}, rows.Single())
+            Assert.Contains("[FEHLER] kaputt.pdf [Seite 1]: Dokument konnte nicht geladen werden", form.txtLog.Text)
+        End Using
+    End Sub
+
 End Class
