@@ -230,6 +230,7 @@ Partial Public Class Form1
         Try
             TabellariasToolStripMenuItem.Checked = My.Settings.Tabellarias
             DateinameAlsSpalteAnzeigenToolStripMenuItem.Checked = My.Settings.DateinameAlsSpalteAnzeigen
+            chkIncludeSubfolders.Checked = (My.Settings.chkIncludeSubfolders = CStr(True))
         Catch ex As Exception
         End Try
 

@@ -33,15 +33,17 @@ Public Class ViewTests
     End Sub
 
     <Fact>
-    Public Sub View_menu_choices_are_kept_for_the_next_start()
+    Public Sub View_menu_and_subfolder_choices_are_kept_for_the_next_start()
         Using form = StartMainWindow()
             form.TabellariasToolStripMenuItem.PerformClick()
             form.DateinameAlsSpalteAnzeigenToolStripMenuItem.PerformClick()
+            form.chkIncludeSubfolders.Checked = True
             Assert.True(Settings.Tabellarias AndAlso Settings.DateinameAlsSpalteAnzeigen)
         End Using
         Using form As New Form1()
             form.Show()
             Assert.True(form.TabellariasToolStripMenuItem.Checked AndAlso form.DateinameAlsSpalteAnzeigenToolStripMenuItem.Checked)
+            Assert.True(form.chkIncludeSubfolders.Checked)
         End Using
     End Sub
 
