@@ -59,7 +59,6 @@ Partial Public Class WiaScanService
 
             result.Success = True
         Catch ex As Exception
-            result.Success = False
             result.Message = "Fehler beim Scannen: " & ex.Message
         End Try
 

@@ -1,18 +1,5 @@
 Public Class OcrRunTests
 
-    Private Shared Function FolderWithPages(ParamArray plates As String()) As String
-        Dim folder = NewTempFolder()
-        For i = 0 To plates.Length - 1
-            Using page = MakePage(New Dictionary(Of Rectangle, String) From {
-                {New Rectangle(1035, 500, 255, 55), "AB1234567" & i},
-                {New Rectangle(430, 418, 250, 58), plates(i)},
-                {New Rectangle(245, 1170, 430, 60), "Anna Schmidt"}})
-                page.Save(Path.Combine(folder, $"seite{i}.png"), Imaging.ImageFormat.Png)
-            End Using
-        Next
-        Return folder
-    End Function
-
     <Fact>
     Public Sub Recognition_reads_the_fields_of_each_page_into_grid_log_and_result_file()
         Using form = StartMainWindow()

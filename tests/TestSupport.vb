@@ -146,6 +146,20 @@ Module TestSupport
             Select(Function(f) Path.GetDirectoryName(f)).First()
     End Function
 
+    ''' <summary>A folder with one page image per plate, holding texts in the default profile's fields.</summary>
+    Public Function FolderWithPages(ParamArray plates As String()) As String
+        Dim folder = NewTempFolder()
+        For i = 0 To plates.Length - 1
+            Using page = MakePage(New Dictionary(Of Rectangle, String) From {
+                {New Rectangle(1035, 500, 255, 55), "AB1234567" & i},
+                {New Rectangle(430, 418, 250, 58), plates(i)},
+                {New Rectangle(245, 1170, 430, 60), "Anna Schmidt"}})
+                page.Save(Path.Combine(folder, $"seite{i}.png"), Imaging.ImageFormat.Png)
+            End Using
+        Next
+        Return folder
+    End Function
+
     ''' <summary>A white A4 page at 300 dpi with each text written inside its rectangle.</summary>
     Public Function MakePage(texts As Dictionary(Of Rectangle, String)) As Bitmap
         Dim page As New Bitmap(2480, 3508)
