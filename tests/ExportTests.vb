@@ -80,4 +80,22 @@ Public Class ExportTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Html_template_is_chosen_and_used_by_the_export_button()
+        Using form = StartMainWindow()
+            LoadResults(form, RowA, RowB)
+            Dim folder = NewTempFolder()
+            Assert.StartsWith("Bitte zuerst eine HTML-Vorlage", ExportTo(form, "HTML-Vorlage", folder).Single())
+
+            Dim template = Path.Combine(NewTempFolder(), "vorlage.html")
+            File.WriteAllText(template, "<p>{{Kennzeichen}}</p>")
+            AnswerDialogs(Sub() form.btnChooseHtmlTemplate.PerformClick(), ChooseFiles(template))
+            Assert.Equal(template, form.lblHtmlTemplatePath.Text)
+
+            Assert.StartsWith("Export erfolgreich abgeschlossen.", ExportTo(form, "HTML-Vorlage", folder).Single())
+            Assert.Equal({"Dokument_1_a.png.html", "Dokument_2_b.png.html"}, Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n))
+            Assert.Equal("<p>K XY 99</p>", File.ReadAllText(Path.Combine(folder, "Dokument_2_b.png.html")))
+        End Using
+    End Sub
+
 End Class

@@ -61,4 +61,16 @@ Public Class OcrRunTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub The_free_licence_reads_at_most_ten_files()
+        Using form = StartMainWindow()
+            Settings.TesseractPath = TessDataFolder()
+            form.txtFolder.Text = FolderWithPages(Enumerable.Repeat("", 11).ToArray())
+
+            Dim shown = AnswerDialogs(Sub() form.btnStart.PerformClick(), DialogResult.OK, DialogResult.OK)
+
+            Assert.Equal({"In Ihrer aktuellen Lizenz werden maximal 10 Dateien verarbeitet.", "Erkennung abgeschlossen: 10 Einträge"}, shown)
+        End Using
+    End Sub
+
 End Class
