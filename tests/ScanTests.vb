@@ -42,9 +42,9 @@ Public Class ScanTests
                 Using dialog As New frmScanSettings()
                     dialog.Show()
                     Assert.Equal(1, dialog.cmbScanner.Items.Count)
+                    dialog.NumericUpDown1.Value = 2
                     Dim request = dialog.GetRequest()
                     request.OutputFolder = Path.Combine(NewTempFolder(), "scans")
-                    request.MaxPages = 2
 
                     Dim result = New WiaScanService().Scan(request)
 
