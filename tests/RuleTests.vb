@@ -60,7 +60,7 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub Lookup_fields_find_rows_in_csv_files_with_and_without_header_and_by_wildcard()
+    Public Sub Other_sources_and_lookups_in_csv_files_with_and_without_header_and_by_wildcard()
         Using form = StartMainWindow()
             Dim folder = NewTempFolder()
             File.WriteAllLines(Path.Combine(folder, "halter_1.csv"), {"Kennzeichen;Halter", "B-XY 1;Bauer"})
@@ -77,11 +77,14 @@ Public Class RuleTests
                 lookup("Halter", "halter_*.csv", True, "Kennzeichen", "Halter"),
                 lookup("Ohne", "ohne_kopf.csv", False, "Spalte1", "Spalte2"),
                 lookup("Fehlt", "halter_1.csv", True, "Kennzeichen", "Halter"),
-                New FieldDefinition With {.Name = "Kennzeichen", .SourceType = "constant", .SourceParameter = "M AB 1234"}}
+                New FieldDefinition With {.Name = "Kennzeichen", .SourceType = "constant", .SourceParameter = "M AB 1234"},
+                New FieldDefinition With {.Name = "Datei", .SourceType = "filename"},
+                New FieldDefinition With {.Name = "Pfad", .SourceType = "filepath"},
+                New FieldDefinition With {.Name = "Breite", .SourceType = "metadata", .SourceParameter = "image_width"}}
 
             Dim row = CType(CallPrivate(form, "ProcessItem", New ProcessingItem With {.FilePath = page, .FileName = "seite.png"}, "", 1, fields, False, Nothing, False), Object())
 
-            Assert.Equal(New Object() {1, "seite.png", page, "Meier Max", "Müller", "", "M AB 1234"}, row)
+            Assert.Equal(New Object() {1, "seite.png", page, "Meier Max", "Müller", "", "M AB 1234", "seite.png", page, "20"}, row)
         End Using
     End Sub
 
