@@ -19,9 +19,8 @@ Public Class OcrRunTests
             Assert.Equal(New Object() {"1", "seite0.png", Path.Combine(folder, "seite0.png"), "AB12345670", "M AB 1234", "Anna", "Schmidt", ""}, row)
             Assert.True(form.DataGridView1.Columns("__RowId").Visible)
             Assert.False(form.DataGridView1.Columns("__FileName").Visible)
-            Dim runtimeData = Path.Combine(Application.StartupPath, "runtime_data")
-            Assert.Equal(2, File.ReadAllLines(Path.Combine(runtimeData, "last_run_results.csv")).Length)
-            Dim log = File.ReadAllText(Path.Combine(runtimeData, "last_run_log.txt"))
+            Assert.Equal(2, File.ReadAllLines(RuntimeDataFile("last_run_results.csv")).Length)
+            Dim log = File.ReadAllText(RuntimeDataFile("last_run_log.txt"))
             Assert.Contains("SmartOCR Final | Feld='Kennzeichen'", log)
             Assert.Contains("Verarbeitung abgeschlossen", log)
             Assert.Contains("SmartOCR Final | Feld='Kennzeichen'", form.txtLog.Text)
@@ -43,8 +42,8 @@ Public Class OcrRunTests
 
             Assert.Equal("Die Verarbeitung wurde abgebrochen.", shown(1))
             Assert.True(form.btnStart.Enabled)
-            Assert.Contains("Abbruch angefordert", File.ReadAllText(Path.Combine(Application.StartupPath, "runtime_data", "last_run_log.txt")))
-            Assert.True(File.ReadAllLines(Path.Combine(Application.StartupPath, "runtime_data", "last_run_results.csv")).Length < 4)
+            Assert.Contains("Abbruch angefordert", File.ReadAllText(RuntimeDataFile("last_run_log.txt")))
+            Assert.True(File.ReadAllLines(RuntimeDataFile("last_run_results.csv")).Length < 4)
         End Using
     End Sub
 
@@ -57,7 +56,7 @@ Public Class OcrRunTests
             Dim shown = AnswerDialogs(Sub() form.btnStart.PerformClick())
 
             Assert.Equal({"Im Tesseract-Pfad wurde keine deu.traineddata gefunden"}, shown)
-            Assert.False(File.Exists(Path.Combine(Application.StartupPath, "runtime_data", "last_run_log.txt")))
+            Assert.False(File.Exists(RuntimeDataFile("last_run_log.txt")))
         End Using
     End Sub
 

@@ -119,7 +119,7 @@ Public Class RuleTests
         Using form = StartMainWindow()
             Dim values As Object() = {7, "a;b.png", "/x/""q"".png", "", "say ""hi""; ok", "Anna", "", ";"}
             LoadResults(form, values)
-            Dim line = File.ReadAllLines(Path.Combine(Application.StartupPath, "runtime_data", "last_run_results.csv"))(1)
+            Dim line = File.ReadAllLines(RuntimeDataFile("last_run_results.csv"))(1)
 
             Assert.Equal(values.Select(Function(v) CStr(v)), CType(CallPrivate(form, "ParseCsvLine", line), List(Of String)))
             Assert.Equal("say ""hi""; ok", form.DataGridView1.Rows(0).Cells("Kennzeichen").Value)

@@ -134,6 +134,11 @@ Module TestSupport
         target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(target, value)
     End Sub
 
+    ''' <summary>A file the program writes under runtime_data beside its executable.</summary>
+    Public Function RuntimeDataFile(name As String) As String
+        Return Path.Combine(Application.StartupPath, "runtime_data", name)
+    End Function
+
     Public Function NewTempFolder() As String
         Dim folder = Path.Combine(Path.GetTempPath(), "ocr2csv_test_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)

@@ -53,7 +53,7 @@ Public Class ViewTests
             CallPrivate(form, "InitializeRunLog")
             CallPrivate(form, "AppendLog", "Eintrag")
             CallPrivate(form, "CloseRunLog")
-            Dim logFile = Path.Combine(Application.StartupPath, "runtime_data", "last_run_log.txt")
+            Dim logFile = RuntimeDataFile("last_run_log.txt")
             Assert.Contains("Eintrag", File.ReadAllText(logFile))
 
             Assert.Empty(AnswerDialogs(Sub() form.LogOrdnerÖffnenToolStripMenuItem.PerformClick()))
@@ -69,7 +69,7 @@ Public Class ViewTests
         Dim folder = NewTempFolder()
         Dim form = StartMainWindow()
         LoadResults(form, PageRow(folder, 1))
-        Dim cache = Path.Combine(Application.StartupPath, "runtime_data", "last_run_results.csv")
+        Dim cache = RuntimeDataFile("last_run_results.csv")
 
         Dim shown = AnswerDialogs(Sub() form.Close(), DialogResult.Cancel)
         Assert.StartsWith("Es sind noch zwischengespeicherte Ergebnisse vorhanden.", shown.Single())
