@@ -179,10 +179,22 @@ Partial Public Class Form1
         LicenseManager.LoadLicense()
         lblLicenseStatus.Text = "Lizenz: " & LicenseManager.GetLicenseDisplayText()
 
+        ' A built-in menu of the log box would win over its ContextMenuStrip, so none is kept.
+        txtLog.ContextMenu = Nothing
         InitializeDynamicPreviewArea()
         InitializeExtraControls()
         BuildRuntimeEditorControls()
         LoadSourceFolderOnStartup()
+
+        ' The formats are only added when the designer supplied none. They are added before the
+        ' profile is loaded, so that the profile can select its saved format.
+        If cmbExportFormat.Items.Count = 0 Then
+            cmbExportFormat.Items.Add("CSV")
+            cmbExportFormat.Items.Add("Excel")
+            cmbExportFormat.Items.Add("JSON")
+            cmbExportFormat.Items.Add("XML")
+            cmbExportFormat.Items.Add("HTML-Vorlage")
+        End If
 
         ' A profile that fails to load is ignored, so the form still opens.
         If My.Settings.last_cmbProfiles <> "" Then
@@ -199,15 +211,7 @@ Partial Public Class Form1
         RefreshProfilesList()
         cmbProfiles.Text = currentProfileName
 
-        ' The formats are only added when the designer supplied none, and the first one is
-        ' preselected.
-        If cmbExportFormat.Items.Count = 0 Then
-            cmbExportFormat.Items.Add("CSV")
-            cmbExportFormat.Items.Add("Excel")
-            cmbExportFormat.Items.Add("JSON")
-            cmbExportFormat.Items.Add("XML")
-            cmbExportFormat.Items.Add("HTML-Vorlage")
-        End If
+        ' The first format is preselected when the profile selected none.
         If cmbExportFormat.SelectedIndex = -1 AndAlso cmbExportFormat.Items.Count > 0 Then
             cmbExportFormat.SelectedIndex = 0
         End If

@@ -64,6 +64,11 @@ Public Class ExportTests
             Dim xml = XDocument.Load(Path.Combine(folder, "export.xml"))
             Assert.Equal("Jan", xml.Root.Element("Datensatz").Element("Vorname").Value)
         End Using
+        ' The chosen format comes back at the next start.
+        Using form As New Form1()
+            form.Show()
+            Assert.Equal("XML", form.cmbExportFormat.Text)
+        End Using
     End Sub
 
     <Fact>

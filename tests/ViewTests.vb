@@ -55,6 +55,9 @@ Public Class ViewTests
             CallPrivate(form, "CloseRunLog")
             Dim logFile = RuntimeDataFile("last_run_log.txt")
             Assert.Contains("Eintrag", File.ReadAllText(logFile))
+            ' Mono keeps the TextBox's built-in menu in Control.context_menu and shows it on right-click
+            ' before the ContextMenuStrip.
+            Assert.Null(GetType(Control).GetField("context_menu", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(form.txtLog))
 
             Assert.Empty(AnswerDialogs(Sub() form.LogOrdnerÖffnenToolStripMenuItem.PerformClick()))
             form.LogDateiZurücksetzenToolStripMenuItem.PerformClick()
