@@ -598,8 +598,10 @@ Partial Public Class Form1
     Private Sub SaveFieldCropImage(source As Bitmap, sourceFilePath As String, field As FieldDefinition, Optional docOffset As Point = Nothing)
         Try
             Dim targetFolder As String = txtCSV_export_Folder.Text.Trim()
-            ' Without an export folder no crops are written.
+            ' Without an export folder no crops are written. Where the box holds the export file, the
+            ' crops go beside it.
             If String.IsNullOrWhiteSpace(targetFolder) Then Return
+            If IO.File.Exists(targetFolder) Then targetFolder = Path.GetDirectoryName(targetFolder)
 
             Dim fieldImageFolder As String = Path.Combine(targetFolder, "_feldausschnitte", Path.GetFileNameWithoutExtension(sourceFilePath))
             If Not Directory.Exists(fieldImageFolder) Then Directory.CreateDirectory(fieldImageFolder)

@@ -2,31 +2,42 @@ Public Class OcrRunTests
 
     <Fact>
     Public Sub Recognition_reads_the_fields_of_each_page_into_grid_log_and_result_file()
-        Using form = StartMainWindow()
-            Dim folder = FolderWithPages("M   AB   1234")
-            Dim exportFolder = NewTempFolder()
-            Settings.TesseractPath = TessDataFolder()
-            form.txtFolder.Text = folder
-            form.txtCSV_export_Folder.Text = exportFolder
-            form.chkSmartOcrRetry.Checked = True
-            form.chkSaveFieldImages.Checked = True
-            form.TabellariasToolStripMenuItem.PerformClick()
+        ' German data alone beside the program is found at start, under a Windows path.
+        Dim besideProgram = Path.Combine(Application.StartupPath, "tessdata")
+        Directory.CreateDirectory(besideProgram)
+        File.Copy(Path.Combine(TessDataFolder(), "deu.traineddata"), Path.Combine(besideProgram, "deu.traineddata"), True)
+        Try
+            Using form = StartMainWindow()
+                Assert.Equal(Application.StartupPath & "\tessdata", Settings.TesseractPath)
+                Dim folder = FolderWithPages("M   AB   1234")
+                ' The box holds the file that "Exportieren nach..." chose; crops go beside it.
+                Dim exportFile = Path.Combine(NewTempFolder(), "export.csv")
+                File.WriteAllText(exportFile, "")
+                form.txtFolder.Text = folder
+                form.txtCSV_export_Folder.Text = exportFile
+                form.chkSmartOcrRetry.Checked = True
+                form.chkSaveFieldImages.Checked = True
+                form.TabellariasToolStripMenuItem.PerformClick()
 
-            Dim shown = AnswerDialogs(Sub() form.btnStart.PerformClick(), DialogResult.OK)
+                Dim shown = AnswerDialogs(Sub() form.btnStart.PerformClick(), DialogResult.OK)
 
-            Assert.Equal({"Erkennung abgeschlossen: 1 Einträge"}, shown)
-            Dim row = CType(GetPrivate(form, "resultsTable"), DataTable).Rows(0).ItemArray
-            Assert.Equal(New Object() {"1", "seite0.png", Path.Combine(folder, "seite0.png"), "AB12345670", "M AB 1234", "Anna", "Schmidt", ""}, row)
-            Assert.True(form.DataGridView1.Columns("__RowId").Visible)
-            Assert.False(form.DataGridView1.Columns("__FileName").Visible)
-            Assert.Equal(2, File.ReadAllLines(RuntimeDataFile("last_run_results.csv")).Length)
-            Dim log = File.ReadAllText(RuntimeDataFile("last_run_log.txt"))
-            Assert.Contains("SmartOCR Final | Feld='Kennzeichen'", log)
-            Assert.Contains("Verarbeitung abgeschlossen", log)
-            Assert.Contains("SmartOCR Final | Feld='Kennzeichen'", form.txtLog.Text)
-            Assert.True(File.Exists(Path.Combine(exportFolder, "_feldausschnitte", "seite0", "02__Kennzeichen__plate.png")))
-            Assert.NotNull(CType(GetPrivate(form, "previewBoxes"), Dictionary(Of String, PictureBox))("Kennzeichen").Image)
-        End Using
+                Assert.Equal({"Erkennung abgeschlossen: 1 Einträge"}, shown)
+                Dim row = CType(GetPrivate(form, "resultsTable"), DataTable).Rows(0).ItemArray
+                Assert.Equal(New Object() {"1", "seite0.png", Path.Combine(folder, "seite0.png"), "AB12345670", "M AB 1234", "Anna", "Schmidt", ""}, row)
+                Assert.True(form.DataGridView1.Columns("__RowId").Visible)
+                Assert.False(form.DataGridView1.Columns("__FileName").Visible)
+                Assert.Equal(2, File.ReadAllLines(RuntimeDataFile("last_run_results.csv")).Length)
+                Dim log = File.ReadAllText(RuntimeDataFile("last_run_log.txt"))
+                Assert.Contains("SmartOCR Final | Feld='Kennzeichen'", log)
+                Assert.Contains("Verarbeitung abgeschlossen", log)
+                Assert.Contains("SmartOCR Final | Feld='Kennzeichen'", form.txtLog.Text)
+                Assert.Equal({"01__Verwendungszweck__case.png", "02__Kennzeichen__plate.png"},
+                             Directory.GetFiles(Path.Combine(Path.GetDirectoryName(exportFile), "_feldausschnitte", "seite0")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n))
+                Assert.NotNull(CType(GetPrivate(form, "previewBoxes"), Dictionary(Of String, PictureBox))("Kennzeichen").Image)
+            End Using
+        Finally
+            Directory.Delete(besideProgram, True)
+        End Try
     End Sub
 
     <Fact>

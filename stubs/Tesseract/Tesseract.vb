@@ -48,7 +48,8 @@ Namespace Tesseract
         Private ReadOnly variables As New Dictionary(Of String, String)
 
         Public Sub New(dataPath As String, language As String, engineMode As EngineMode)
-            Me.dataPath = dataPath
+            ' The wrapper takes Windows paths too, so backslashes become this system's separator.
+            Me.dataPath = dataPath.Replace("\"c, Path.DirectorySeparatorChar)
             Me.language = language
         End Sub
 
@@ -65,8 +66,8 @@ Namespace Tesseract
                 args.Add("-c")
                 args.Add(kvp.Key & "=" & kvp.Value)
             Next
-            args.Add("txt")
-            args.Add("tsv")
+            ' Set as variables, not as config names, which only a data folder with configs/ knows.
+            args.AddRange({"-c", "tessedit_create_txt=1", "-c", "tessedit_create_tsv=1"})
 
             Try
                 RunTool("tesseract", args)
