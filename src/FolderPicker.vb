@@ -53,7 +53,7 @@ Public Class FolderPicker
         Sub SetFilter()
     End Interface
 
-    <ComImport, Guid("d57c7288-d4ad-4768-be02-9d969532d960")>
+    <ComImport, Guid("DC1C5A9C-E88A-4dde-A5A1-60F82A20AEF7")>
     Private Class FileOpenDialog
     End Class
 
@@ -75,7 +75,7 @@ Public Class FolderPicker
         ' A blank or nonexistent start path is skipped, leaving the dialog's default location.
         If Not String.IsNullOrWhiteSpace(initialPath) AndAlso System.IO.Directory.Exists(initialPath) Then
             Dim s_start As IShellItem = Nothing
-            Call SHCreateItemFromParsingName(initialPath, IntPtr.Zero, s_start)
+            Call SHCreateItemFromParsingName(initialPath, IntPtr.Zero, GetType(IShellItem).GUID, s_start)
             durchsuche_Ordner_Dialog.SetFolder(s_start)
         End If
 
@@ -97,10 +97,11 @@ Public Class FolderPicker
     End Function
 
     <DllImport("shell32.dll", CharSet:=CharSet.Unicode, PreserveSig:=False)>
-    Private Shared Function SHCreateItemFromParsingName(
+    Private Shared Sub SHCreateItemFromParsingName(
         ByVal pszPath As String,
         ByVal pbc As IntPtr,
-        <MarshalAs(UnmanagedType.Interface)> ByRef ppv As IShellItem) As Integer
-    End Function
+        <MarshalAs(UnmanagedType.LPStruct)> ByVal riid As Guid,
+        <MarshalAs(UnmanagedType.Interface)> ByRef ppv As IShellItem)
+    End Sub
 
 End Class

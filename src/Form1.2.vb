@@ -376,8 +376,8 @@ Partial Public Class Form1
         If String.IsNullOrWhiteSpace(field.FormatName) Then field.FormatName = "text"
         If String.IsNullOrWhiteSpace(field.FieldRole) Then field.FieldRole = "data"
         If String.IsNullOrWhiteSpace(field.ExportColumnName) Then field.ExportColumnName = field.Name
-        If String.IsNullOrWhiteSpace(field.LookupSeparator) Then field.LookupSeparator = ","
         If String.IsNullOrWhiteSpace(field.LookupSeparator) Then field.LookupSeparator = ";"
+        If String.IsNullOrWhiteSpace(field.LookupSeparator) Then field.LookupSeparator = ","
 
         ' Helper and action-only fields are always kept out of the table, whatever their export
         ' flag was.

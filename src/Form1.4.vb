@@ -90,7 +90,7 @@ Partial Public Class Form1
                 End If
 
             Case "plate"
-                If Regex.IsMatch(cleanedProcessed, "^[A-ZÄÖÜ]{1,3}\s+[A-Z]{1,2}\s+\d{1,4}$") Then
+                If Regex.IsMatch(cleanedProcessed, "^[A-ZÄÖÜ]{1,3}\s*[A-Z]{1,2}\s*\d{1,4}$") Then
                     score += 90
                 Else
                     score -= 25
@@ -154,14 +154,14 @@ Partial Public Class Form1
 
         Dim cleaned As String = NormalizeText(processedText)
 
-        ' Blank text fails before the format is checked, so the empty formats only pass here when
-        ' some text remains.
-        If String.IsNullOrWhiteSpace(cleaned) Then
-            Return False
-        End If
-
         ' A null format becomes "" here and falls to Case Else, unlike in EvaluateSmartOcrResult.
         Dim fmt As String = If(formatName, "").Trim().ToLowerInvariant()
+
+        ' Blank text fails before the format is checked, except for the empty formats, whose
+        ' post-processing always gives blank text.
+        If String.IsNullOrWhiteSpace(cleaned) AndAlso Not {"empty", "blank", "leer"}.Contains(fmt) Then
+            Return False
+        End If
 
         Select Case fmt
             Case "date", "zip_only", "zip", "street", "plate",
@@ -219,7 +219,7 @@ Partial Public Class Form1
                         If m.Success Then Return Regex.Replace(m.Value, "\s+", " ").Trim()
 
                         ' Second try with all spaces removed. The plate is then returned without
-                        ' spaces, which the "plate" score pattern rejects.
+                        ' spaces, which the "plate" score pattern also accepts.
                         m = Regex.Match(text.Replace(" ", ""), "\b[A-ZÄÖÜ]{1,3}[A-Z]{1,2}\d{1,4}\b")
                         If m.Success Then Return m.Value.Trim()
 

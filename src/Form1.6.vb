@@ -28,6 +28,14 @@ Partial Public Class Form1
         End If
 
         previewFlow.SuspendLayout()
+        ' The old tiles are released with their images; disposing a tile disposes its label and
+        ' picture box.
+        For Each oldPic In previewBoxes.Values
+            If oldPic.Image IsNot Nothing Then oldPic.Image.Dispose()
+        Next
+        For Each oldTile In previewFlow.Controls.Cast(Of Control)().ToList()
+            oldTile.Dispose()
+        Next
         previewFlow.Controls.Clear()
         previewBoxes.Clear()
 
@@ -101,7 +109,9 @@ Partial Public Class Form1
                 Dim r = ApplyOffsetToRectangle(field.ToRectangle(), docOffset)
                 ' Wichtig: Die PictureBox bekommt ein unabhängiges Bitmap.
                 ' So bleibt die Kachel auch nach dem Freigeben von bmp gültig.
-                pic.Image = New Bitmap(Module1.GetCropBitmap(bmp, r))
+                Using crop = Module1.GetCropBitmap(bmp, r)
+                    pic.Image = New Bitmap(crop)
+                End Using
             Next
         End Using
     End Sub

@@ -580,6 +580,8 @@ Partial Public Class Form1
         Dim refineYStart As Integer = Math.Max(searchRect.Y, overallBestPoint.Y - 2)
         Dim refineXEnd As Integer = Math.Min(maxX, overallBestPoint.X + 2)
         Dim refineYEnd As Integer = Math.Min(maxY, overallBestPoint.Y + 2)
+        ' Full-sampled sums are only comparable with each other, so the refine pass starts afresh.
+        overallBestScore = Long.MaxValue
 
         For yStart As Integer = refineYStart To refineYEnd
             For xStart As Integer = refineXStart To refineXEnd

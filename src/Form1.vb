@@ -234,7 +234,8 @@ Partial Public Class Form1
         Dim line As String = $"[{DateTime.Now:HH:mm:ss.fff}] {message}"
 
         Try
-            If logWriter IsNot Nothing Then
+            ' A call from another thread is written once, by the marshalled call below.
+            If logWriter IsNot Nothing AndAlso (txtLog Is Nothing OrElse Not txtLog.InvokeRequired) Then
                 logWriter.WriteLine(line)
             End If
         Catch
@@ -325,8 +326,8 @@ Partial Public Class Form1
         lastLoadedTempResultLineCount = 0
 
         Try
-            ' The old file is removed so that the header append below starts a new file. Delete
-            ' errors are swallowed.
+            ' The old file is removed. Delete errors are swallowed, since the header write that
+            ' follows starts the file anew.
             If File.Exists(currentTempResultFilePath) Then
                 File.Delete(currentTempResultFilePath)
             End If
@@ -344,7 +345,8 @@ Partial Public Class Form1
             Next
 
             ' The header is always joined with ";", regardless of the separator chosen for export.
-            File.AppendAllText(
+            ' It overwrites the file, so no rows of an earlier run that could not be deleted remain.
+            File.WriteAllText(
             currentTempResultFilePath,
             String.Join(";", headerParts) & Environment.NewLine,
             Encoding.UTF8

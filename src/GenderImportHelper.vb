@@ -99,8 +99,11 @@ Module GenderImportHelper
             End While
         End Using
 
-        ' The target file stays untouched when nothing new was found.
+        ' The target file stays untouched when nothing new was found. A last line without a line
+        ' break is ended first, so the first new row starts a line of its own.
         If newRows.Count > 0 Then
+            Dim existingText = File.ReadAllText(targetFile, targetEncoding)
+            If existingText.Length > 0 AndAlso Not existingText.EndsWith(vbLf) Then File.AppendAllText(targetFile, Environment.NewLine, targetEncoding)
             File.AppendAllLines(targetFile, newRows, targetEncoding)
         End If
 

@@ -310,7 +310,7 @@ Public Module HtmlTemplateExporter
         Dim withoutExtension As String =
             If(String.IsNullOrWhiteSpace(extension),
                fileName,
-               Path.GetFileNameWithoutExtension(fileName))
+               fileName.Substring(0, fileName.Length - extension.Length))
 
         For Each invalidChar As Char In Path.GetInvalidFileNameChars()
             withoutExtension = withoutExtension.Replace(invalidChar, "_"c)

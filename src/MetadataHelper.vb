@@ -55,8 +55,9 @@ Module MetadataHelper
                 Case "pdf_author" : Return ExtractPdfValue(content, "/Author")
                 Case "pdf_subject" : Return ExtractPdfValue(content, "/Subject")
                 Case "pdf_keywords" : Return ExtractPdfValue(content, "/Keywords")
-                ' This counts literal occurrences of the string rather than parsing the page tree.
-                Case "pdf_page_count" : Return CountOccurrences(content, "/Type /Page").ToString()
+                ' This counts literal occurrences of the string rather than parsing the page tree;
+                ' the page tree nodes ("/Type /Pages") are taken off again.
+                Case "pdf_page_count" : Return (CountOccurrences(content, "/Type /Page") - CountOccurrences(content, "/Type /Pages")).ToString()
             End Select
         Catch : End Try
         Return ""

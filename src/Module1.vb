@@ -26,11 +26,12 @@ Module Module1
                     ' example, index 5 on a 3-page PDF renders page 2, the last one (zero-based).
                     Dim pageIndex = Math.Max(0, Math.Min(pdfPageIndex, pdf.PageCount - 1))
                     ' 300 DPI
-                    Dim img As Image = pdf.Render(pageIndex, 2480, 3508, 300, 300, PdfRenderFlags.ForPrinting)
-                    ' The new Bitmap copies the rendered or loaded image, so the returned bitmap
-                    ' stays usable after the Using block disposes the source. For image files this
-                    ' also releases the lock that Image.FromFile holds on the file.
-                    Return New Bitmap(img)
+                    Using img As Image = pdf.Render(pageIndex, 2480, 3508, 300, 300, PdfRenderFlags.ForPrinting)
+                        ' The new Bitmap copies the rendered or loaded image, so the returned
+                        ' bitmap stays usable after the Using block disposes the source. For image
+                        ' files this also releases the lock that Image.FromFile holds on the file.
+                        Return New Bitmap(img)
+                    End Using
                 End Using
             Else
                 Using img As Image = Image.FromFile(curPath)

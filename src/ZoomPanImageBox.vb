@@ -55,6 +55,12 @@ Public Class ZoomPanImageBox : Inherits PictureBox
         End Set
     End Property
 
+    ''' <summary> Gibt mit dem Steuerelement auch das Vorschau-Bitmap frei, das es besitzt. </summary>
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If disposing AndAlso _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
+
     ''' <summary> (Lesen/Schreiben) Zoomfaktor; geklemmt; ruft ein Neuzeichnen der PictureBox auf. </summary>
     Public Property ZoomFactor As Double
         Get
@@ -310,10 +316,13 @@ Public Module ZoomPanHelpers
         Dim imgY = CInt(Math.Round((selRect.Y - imgRect.Y) * scaleY))
         Dim imgW = CInt(Math.Round(selRect.Width * scaleX))
         Dim imgH = CInt(Math.Round(selRect.Height * scaleY))
-        ' The origin is kept at 0 or above and the size at 1 or more, then the size is trimmed at
-        ' the right and bottom image edges.
-        imgX = Math.Max(0, imgX)
-        imgY = Math.Max(0, imgY)
+        ' The origin is kept inside the image, the size shrinking by what was cut off before the
+        ' left and top edges, and the size at 1 or more, then the size is trimmed at the right
+        ' and bottom image edges.
+        imgW += Math.Min(0, imgX)
+        imgH += Math.Min(0, imgY)
+        imgX = Math.Min(imgSize.Width - 1, Math.Max(0, imgX))
+        imgY = Math.Min(imgSize.Height - 1, Math.Max(0, imgY))
         imgW = Math.Max(1, imgW)
         imgH = Math.Max(1, imgH)
         If imgX + imgW > imgSize.Width Then imgW = imgSize.Width - imgX

@@ -177,7 +177,7 @@ Public Class frmProfileManager
                 Dim sourceFile = ofd.FileName
                 ' The imported profile keeps the source file name, so its profile name is that
                 ' name without the extension.
-                Dim targetFile = Path.Combine(profilesFolder, Path.GetFileName(sourceFile))
+                Dim targetFile = Path.Combine(profilesFolder, Path.GetFileNameWithoutExtension(sourceFile) & ".json")
 
                 If File.Exists(targetFile) Then
                     Dim result = MessageBox.Show("Ein Profil mit diesem Namen existiert bereits." & vbCrLf & vbCrLf & "Soll es überschrieben werden?", "Profil importieren", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
@@ -250,7 +250,7 @@ Public Class frmProfileManager
                 ' Unlike the single import, same-named profiles are replaced here without a
                 ' prompt. A failed copy stops the loop, and files already copied are kept.
                 For Each sourceFile In ofd.FileNames
-                    Dim targetFile = Path.Combine(profilesFolder, Path.GetFileName(sourceFile))
+                    Dim targetFile = Path.Combine(profilesFolder, Path.GetFileNameWithoutExtension(sourceFile) & ".json")
                     File.Copy(sourceFile, targetFile, True)
                 Next
 

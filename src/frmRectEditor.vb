@@ -503,7 +503,7 @@ Public Class frmRectEditor
         ApplySelectedFieldChanges()
     End Sub
 
-    Private Sub ApplySelectedFieldChanges()
+    Private Function ApplySelectedFieldChanges() As Boolean
         Dim selectedField = FindSelectedField()
         Dim x, y, w, h As Integer
 
@@ -519,14 +519,14 @@ Public Class frmRectEditor
 
             If String.IsNullOrWhiteSpace(requestedName) Then
                 MessageBox.Show("Bitte einen Feldnamen eingeben.")
-                Return
+                Return False
             End If
 
             ' The check ignores case, because FindSelectedField matches names that way. Two names
             ' that differ only in case would make selection ambiguous.
             If FieldDefinitions.Any(Function(f) Not ReferenceEquals(f, selectedField) AndAlso String.Equals(f.Name, requestedName, StringComparison.OrdinalIgnoreCase)) Then
                 MessageBox.Show("Ein Feld mit diesem Namen existiert bereits.")
-                Return
+                Return False
             End If
 
             Dim sourceType As String = If(cmbSourceTypeEditor.Text, "image_region").Trim()
@@ -545,9 +545,9 @@ Public Class frmRectEditor
            FieldDefinitions.Any(Function(f) Not ReferenceEquals(f, selectedField) AndAlso
                                          f.IsEnabled AndAlso
                                          f.ExportToTable AndAlso
-                                         String.Equals(If(f.ExportColumnName, f.Name), exportColumnName, StringComparison.OrdinalIgnoreCase)) Then
+                                         String.Equals(f.GetEffectiveExportColumnName(), exportColumnName, StringComparison.OrdinalIgnoreCase)) Then
                 MessageBox.Show("Ein Feld mit diesem Exportspaltennamen existiert bereits.")
-                Return
+                Return False
             End If
 
             selectedField.Name = requestedName
@@ -612,7 +612,8 @@ Public Class frmRectEditor
             SaveReferenceAnchorFromControls()
             picPagePreview.Invalidate()
         End If
-    End Sub
+        Return True
+    End Function
 
     Private Sub AddField()
         Dim newField As New FieldDefinition() With {
@@ -748,8 +749,8 @@ Public Class frmRectEditor
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
 
         ' Apply runs before normalizing and before storing the anchor. If it shows a validation
-        ' message, the dialog still closes with OK and the rejected edits are dropped.
-        ApplySelectedFieldChanges()
+        ' message, the dialog stays open so that the edits can be corrected.
+        If Not ApplySelectedFieldChanges() Then Return
         NormalizeFieldOrders()
         SaveReferenceAnchorFromControls()
         Me.DialogResult = DialogResult.OK
@@ -990,6 +991,10 @@ Public Class frmRectEditor
                 ' This commits every pending edit in the panel, not only the new rectangle. If the
                 ' name or export column is rejected, the drawn rectangle is discarded too.
                 ApplySelectedFieldChanges()
+                picPagePreview.Invalidate()
+            Else
+                ' A drag with no field selected ends here without a rectangle.
+                isDragging = False
                 picPagePreview.Invalidate()
             End If
         End If

@@ -22,7 +22,7 @@ Public Class GenderTests
     Public Sub Import_appends_new_names_in_the_layout_of_the_target_list()
         Dim folder = NewTempFolder()
         Dim target = Path.Combine(folder, "ziel.csv")
-        File.WriteAllLines(target, {"vorname,anzahl,geschlecht", "Anna,5,w"})
+        File.WriteAllText(target, "vorname,anzahl,geschlecht" & vbLf & "Anna,5,w")
         Dim source = Path.Combine(folder, "quelle.csv")
         File.WriteAllLines(source, {"Kontakt,Anrede", "ANNA,Frau", "Jörg Peter,Herr", "Sam,, m", "Kim,Divers", "Jörg,Herr", "Ute,""Frau"})
 

@@ -16,6 +16,7 @@ Public Class HtmlExportTests
             Dim fields = CType(CallPrivate(form, "GetExportFields"), List(Of FieldDefinition))
 
             Dim first = HtmlTemplateExporter.ExportRows(table, table.Rows.Cast(Of DataRow)(), fields, 0, options)
+            options.FileNamePattern &= ".html"
             Dim second = HtmlTemplateExporter.ExportRows(table, table.Rows.Cast(Of DataRow)().Take(1), fields, 0, options)
 
             Assert.Equal({"M AB 1234_1.html", "K XY 99_2.html"}, first.CreatedFiles.Select(Function(f) Path.GetFileName(f)))

@@ -21,6 +21,7 @@ Public Class PdfTests
 
             Dim items = CType(CallPrivate(form, "BuildInitialProcessingItems", New List(Of String) From {pngPath, pdfPath}, folder), List(Of ProcessingItem))
             Assert.Equal({1, 3}, items.Select(Function(i) i.PageCount))
+            Assert.Equal("3", MetadataHelper.GetPdfMetadataValue("pdf_page_count", pdfPath))
             Assert.True(CBool(CallPrivate(form, "NeedsPdfPageSelection", items)))
 
             Using dialog As New frmPdfPageSelection()

@@ -34,21 +34,25 @@ Public Class RectEditorTests
                            editor.btnDrawRect.PerformClick()
                            Dim shown = editor.picPagePreview.GetCurrentImageDisplayRectangle()
                            Dim scale = shown.Width / 2480.0
-                           Dim start As New Point(shown.X + CInt(100 * scale), shown.Y + CInt(300 * scale))
+                           Dim start As New Point(shown.X - 10, shown.Y + CInt(300 * scale))
                            Dim [end] As New Point(shown.X + CInt(900 * scale), shown.Y + CInt(700 * scale))
                            CallPrivate(editor, "picPagePreview_MouseDown", editor.picPagePreview, New MouseEventArgs(MouseButtons.Left, 1, start.X, start.Y, 0))
                            CallPrivate(editor, "picPagePreview_MouseMove", editor.picPagePreview, New MouseEventArgs(MouseButtons.Left, 1, [end].X, [end].Y, 0))
                            CallPrivate(editor, "picPagePreview_MouseUp", editor.picPagePreview, New MouseEventArgs(MouseButtons.Left, 1, [end].X, [end].Y, 0))
-                           Assert.InRange(CInt(editor.txtX.Text), 95, 105)
-                           Assert.InRange(CInt(editor.txtW.Text), 790, 810)
+                           Assert.Equal(0, CInt(editor.txtX.Text))
+                           Assert.InRange(CInt(editor.txtW.Text), 890, 910)
 
+                           editor.txtFieldNameEditor.Text = "Datum"
+                           editor.btnOK.PerformClick()
+                           Assert.Equal(DialogResult.None, editor.DialogResult)
+                           editor.txtFieldNameEditor.Text = "Vorname"
                            editor.btnOK.PerformClick()
                            Return DialogResult.OK
                        End Function
 
-            Dim messages = AnswerDialogs(Sub() form.btnRectEditor.PerformClick(), work, DialogResult.OK, DialogResult.OK, DialogResult.Yes, DialogResult.OK)
+            Dim messages = AnswerDialogs(Sub() form.btnRectEditor.PerformClick(), work, DialogResult.OK, DialogResult.OK, DialogResult.Yes, DialogResult.OK, DialogResult.OK)
 
-            Assert.Equal({"Bitte einen Feldnamen eingeben.", "Ein Feld mit diesem Namen existiert bereits.", "Feld 'Geschlecht' wirklich löschen?", "Felder und Koordinaten übernommen."}, messages.Skip(1))
+            Assert.Equal({"Bitte einen Feldnamen eingeben.", "Ein Feld mit diesem Namen existiert bereits.", "Feld 'Geschlecht' wirklich löschen?", "Ein Feld mit diesem Namen existiert bereits.", "Felder und Koordinaten übernommen."}, messages.Skip(1))
             Dim saved = JsonSerializer.Deserialize(Of RectProfileItem)(File.ReadAllText(Path.Combine(Application.StartupPath, "Profiles", "profil1.json")))
             Assert.Equal({"Verwendungszweck", "Kennzeichen", "Vorname", "Nachname", "Datum"}, saved.Fields.Select(Function(f) f.Name))
             Dim datum = saved.Fields.Single(Function(f) f.Name = "Datum")

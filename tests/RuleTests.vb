@@ -40,7 +40,7 @@ Public Class RuleTests
             Assert.True(good("date", "12.03.2024", 0.4F, 120))
             Assert.False(good("date", "12.03.2024", 0.44F, 100))
             Assert.True(good("plate", "B AB 1", 0.45F, 100))
-            Assert.False(good("empty", "", 1.0F, 500))
+            Assert.True(good("empty", "", 0F, -10))
             Assert.True(good("text", "abc", 0.6F, 10))
             Assert.False(good("text", "ab", 0.9F, 74))
         End Using
@@ -73,10 +73,13 @@ Public Class RuleTests
             Dim lookup = Function(name As String, file As String, header As Boolean, column As String, returns As String) New FieldDefinition With {
                 .Name = name, .SourceType = "lookup_csv", .LookupFilePath = Path.Combine(folder, file), .LookupHasHeader = header,
                 .LookupKeyField = "Kennzeichen", .LookupKeyColumnName = column, .LookupReturnField = returns, .LookupSeparator = If(header, ";", ",")}
+            Dim blankSeparator = lookup("Trenner", "halter_2.csv", True, "Kennzeichen", "Halter")
+            blankSeparator.LookupSeparator = ""
             Dim fields As New List(Of FieldDefinition) From {
                 lookup("Halter", "halter_*.csv", True, "Kennzeichen", "Halter"),
                 lookup("Ohne", "ohne_kopf.csv", False, "Spalte1", "Spalte2"),
                 lookup("Fehlt", "halter_1.csv", True, "Kennzeichen", "Halter"),
+                blankSeparator,
                 New FieldDefinition With {.Name = "Kennzeichen", .SourceType = "constant", .SourceParameter = "M AB 1234"},
                 New FieldDefinition With {.Name = "Datei", .SourceType = "filename"},
                 New FieldDefinition With {.Name = "Pfad", .SourceType = "filepath"},
@@ -84,7 +87,7 @@ Public Class RuleTests
 
             Dim row = CType(CallPrivate(form, "ProcessItem", New ProcessingItem With {.FilePath = page, .FileName = "seite.png"}, "", 1, fields, False, Nothing, False), Object())
 
-            Assert.Equal(New Object() {1, "seite.png", page, "Meier Max", "Müller", "", "M AB 1234", "seite.png", page, "20"}, row)
+            Assert.Equal(New Object() {1, "seite.png", page, "Meier Max", "Müller", "", "Meier Max", "M AB 1234", "seite.png", page, "20"}, row)
         End Using
     End Sub
 

@@ -43,6 +43,7 @@ Module TestSupport
         Dim shown As New List(Of String)
         Dim pending As New Queue(Of Object)(answers)
         Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim failure As Exception = Nothing
         Using timer As New Timer With {.Interval = 50}
             AddHandler timer.Tick,
                 Sub()
@@ -56,13 +57,22 @@ Module TestSupport
                             dialog.DialogResult = CType(answer, DialogResult)
                         Else
                             ' Run from the dialog's own message loop, so that dialogs the handler
-                            ' opens are answered by later ticks.
-                            dialog.BeginInvoke(New Action(Sub() dialog.DialogResult = handler(dialog)))
+                            ' opens are answered by later ticks. A failed assertion closes the
+                            ' dialog and is raised once the action returns.
+                            dialog.BeginInvoke(New Action(Sub()
+                                                              Try
+                                                                  dialog.DialogResult = handler(dialog)
+                                                              Catch ex As Exception
+                                                                  failure = ex
+                                                                  dialog.DialogResult = DialogResult.Cancel
+                                                              End Try
+                                                          End Sub))
                         End If
                     Next
                 End Sub
             timer.Start()
             action()
+            If failure IsNot Nothing Then Throw failure
             ' Work that goes on after the action returns (an awaited run) is waited for until every
             ' answer is used.
             Dim deadline = DateTime.Now.AddSeconds(120)
