@@ -32,8 +32,11 @@ Module GenderImportHelper
         Dim result As New GenderImportResult()
         Dim targetFormat = DetectGenderTargetFormat(targetFile)
 
+        ' Read once: the lines give the existing names, the text's end tells whether the last line
+        ' is ended.
+        Dim existingText = File.ReadAllText(targetFile, targetEncoding)
         Dim existingNames As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
-        For Each line In File.ReadAllLines(targetFile, targetEncoding)
+        For Each line In existingText.Split({vbCrLf, vbLf, vbCr}, StringSplitOptions.None)
             Dim existingEntry = TryParseGenderLine(line)
             If existingEntry.HasValue Then
                 existingNames.Add(existingEntry.Value.NameKey)
@@ -102,7 +105,6 @@ Module GenderImportHelper
         ' The target file stays untouched when nothing new was found. A last line without a line
         ' break is ended first, so the first new row starts a line of its own.
         If newRows.Count > 0 Then
-            Dim existingText = File.ReadAllText(targetFile, targetEncoding)
             If existingText.Length > 0 AndAlso Not existingText.EndsWith(vbLf) Then File.AppendAllText(targetFile, Environment.NewLine, targetEncoding)
             File.AppendAllLines(targetFile, newRows, targetEncoding)
         End If
