@@ -33,7 +33,7 @@ Partial Class Form1
     Friend WithEvents lblLicenseStatus As Label
     Friend WithEvents MenuStrip1 As MenuStrip
     Friend WithEvents AnsichtToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents TabellariasToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ZeilennummerAlsSpalteAnzeigenToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents LizenzToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents DateinameAlsSpalteAnzeigenToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents LizenzAktivierenToolStripMenuItem As ToolStripMenuItem
@@ -45,7 +45,7 @@ Partial Class Form1
     Friend WithEvents Label2 As Label
     Friend WithEvents Panel2 As Panel
     Friend WithEvents Label4 As Label
-    Friend WithEvents Button1 As Button
+    Friend WithEvents btnProfileManager As Button
     Friend WithEvents GroupBox1 As GroupBox
     Friend WithEvents Label8 As Label
     Friend WithEvents Panel3 As Panel

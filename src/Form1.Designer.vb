@@ -27,7 +27,7 @@ Partial Class Form1
         Me.btnBrowseFolder = New System.Windows.Forms.Button()
         Me.chkExportSysColumn = New System.Windows.Forms.ComboBox()
         Me.chkSaveFieldImages = New System.Windows.Forms.CheckBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btnProfileManager = New System.Windows.Forms.Button()
         Me.chkIncludeSubfolders = New System.Windows.Forms.CheckBox()
         Me.chkSmartOcrRetry = New System.Windows.Forms.CheckBox()
         Me.btnEditHtmlTemplate = New System.Windows.Forms.Button()
@@ -50,7 +50,7 @@ Partial Class Form1
         Me.lblLicenseStatus = New System.Windows.Forms.Label()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.AnsichtToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.TabellariasToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ZeilennummerAlsSpalteAnzeigenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.DateinameAlsSpalteAnzeigenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.LizenzToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.LizenzAktivierenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -312,17 +312,17 @@ Partial Class Form1
         "Unterverzeichnis " & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "[_feldausschnitte] als eigene Bilder abgespeichert.")
         Me.chkSaveFieldImages.UseVisualStyleBackColor = True
         '
-        'Button1
+        'btnProfileManager
         '
-        Me.Button1.FlatAppearance.BorderSize = 0
-        Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.Button1.Location = New System.Drawing.Point(905, 8)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(210, 33)
-        Me.Button1.TabIndex = 25
-        Me.Button1.Text = "⚙ Profile verwalten..."
-        Me.ToolTip1.SetToolTip(Me.Button1, "Scan Profile hinzufügen,löschen, exportieren und importieren..." & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10))
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnProfileManager.FlatAppearance.BorderSize = 0
+        Me.btnProfileManager.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.btnProfileManager.Location = New System.Drawing.Point(905, 8)
+        Me.btnProfileManager.Name = "btnProfileManager"
+        Me.btnProfileManager.Size = New System.Drawing.Size(210, 33)
+        Me.btnProfileManager.TabIndex = 25
+        Me.btnProfileManager.Text = "⚙ Profile verwalten..."
+        Me.ToolTip1.SetToolTip(Me.btnProfileManager, "Scan Profile hinzufügen,löschen, exportieren und importieren..." & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10))
+        Me.btnProfileManager.UseVisualStyleBackColor = True
         '
         'chkIncludeSubfolders
         '
@@ -570,17 +570,17 @@ Partial Class Form1
         '
         'AnsichtToolStripMenuItem
         '
-        Me.AnsichtToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TabellariasToolStripMenuItem, Me.DateinameAlsSpalteAnzeigenToolStripMenuItem})
+        Me.AnsichtToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZeilennummerAlsSpalteAnzeigenToolStripMenuItem, Me.DateinameAlsSpalteAnzeigenToolStripMenuItem})
         Me.AnsichtToolStripMenuItem.Name = "AnsichtToolStripMenuItem"
         Me.AnsichtToolStripMenuItem.Size = New System.Drawing.Size(86, 30)
         Me.AnsichtToolStripMenuItem.Text = "Ansicht"
         '
-        'TabellariasToolStripMenuItem
+        'ZeilennummerAlsSpalteAnzeigenToolStripMenuItem
         '
-        Me.TabellariasToolStripMenuItem.CheckOnClick = True
-        Me.TabellariasToolStripMenuItem.Name = "TabellariasToolStripMenuItem"
-        Me.TabellariasToolStripMenuItem.Size = New System.Drawing.Size(382, 34)
-        Me.TabellariasToolStripMenuItem.Text = "Zeilennummer als Spalte anzeigen"
+        Me.ZeilennummerAlsSpalteAnzeigenToolStripMenuItem.CheckOnClick = True
+        Me.ZeilennummerAlsSpalteAnzeigenToolStripMenuItem.Name = "ZeilennummerAlsSpalteAnzeigenToolStripMenuItem"
+        Me.ZeilennummerAlsSpalteAnzeigenToolStripMenuItem.Size = New System.Drawing.Size(382, 34)
+        Me.ZeilennummerAlsSpalteAnzeigenToolStripMenuItem.Text = "Zeilennummer als Spalte anzeigen"
         '
         'DateinameAlsSpalteAnzeigenToolStripMenuItem
         '
@@ -725,7 +725,7 @@ Partial Class Form1
         Me.Panel2.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Panel2.BackColor = System.Drawing.SystemColors.ControlLight
-        Me.Panel2.Controls.Add(Me.Button1)
+        Me.Panel2.Controls.Add(Me.btnProfileManager)
         Me.Panel2.Controls.Add(Me.cmbProfiles)
         Me.Panel2.Controls.Add(Me.btnRectEditor)
         Me.Panel2.Location = New System.Drawing.Point(12, 201)

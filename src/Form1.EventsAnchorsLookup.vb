@@ -207,9 +207,9 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub TabellariasToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TabellariasToolStripMenuItem.Click
+    Private Sub ZeilennummerAlsSpalteAnzeigenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ZeilennummerAlsSpalteAnzeigenToolStripMenuItem.Click
 
-        My.Settings.Tabellarias = Me.TabellariasToolStripMenuItem.Checked
+        My.Settings.Tabellarias = Me.ZeilennummerAlsSpalteAnzeigenToolStripMenuItem.Checked
         My.Settings.Save()
 
     End Sub
@@ -275,7 +275,7 @@ Partial Public Class Form1
 
         If IO.File.Exists(jsonPath) Then
             Try
-                Dim encoding As Encoding = filees_detection.DetectTextEncoding(jsonPath)
+                Dim encoding As Encoding = file_encoding_detection.DetectTextEncoding(jsonPath)
 
                 Dim jsonText As String = IO.File.ReadAllText(jsonPath, encoding)
 
@@ -335,7 +335,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub btnProfileManager_Click(sender As Object, e As EventArgs) Handles btnProfileManager.Click
 
         Using frm As New frmProfileManager()
 
@@ -707,7 +707,7 @@ Partial Public Class Form1
         End If
 
         ' -----------------------------------------------------------------------------------
-        ' Neu: Loader kann eine einzelne Datei oder mehrere Dateien über Wildcard verarbeiten
+        ' Loader kann eine einzelne Datei oder mehrere Dateien über Wildcard verarbeiten
         ' -----------------------------------------------------------------------------------
         Dim filesToRead As New List(Of String)
 
@@ -733,7 +733,7 @@ Partial Public Class Form1
         End If
 
         ' -------------------------------------------
-        ' Neu: Loader iteriert über alle gefundenen Dateien
+        ' Loader iteriert über alle gefundenen Dateien
         ' -------------------------------------------
         Dim rowCounter As Integer = 0
         Dim headers() As String = Nothing

@@ -328,11 +328,11 @@ Partial Public Class Form1
 
             Dim savedFileName As String = IO.Path.GetFileName(exportFilePath)
             ' ".xlsx" is shown as "XLSX".
-            Dim extenstion As String = IO.Path.GetExtension(exportFilePath).ToUpperInvariant().Replace(".", "")
+            Dim extension As String = IO.Path.GetExtension(exportFilePath).ToUpperInvariant().Replace(".", "")
             If MessageBox.Show(
             "Export erfolgreich abgeschlossen." & vbCrLf & vbCrLf &
             "Datei: " & savedFileName & vbCrLf &
-            "Typ: " & extenstion & vbCrLf &
+            "Typ: " & extension & vbCrLf &
             "Datensätze: " & rowsToExport.Count.ToString() & vbCrLf &
             If(hasSelection, "Exportumfang: nur markierte Zeilen" & vbCrLf, "Exportumfang: alle Zeilen" & vbCrLf) & vbCrLf &
             "Im Explorer anzeigen?",

@@ -232,7 +232,7 @@ Partial Public Class Form1
         LicenseManager.GetLicenseDisplayText()
 
         Try
-            TabellariasToolStripMenuItem.Checked = My.Settings.Tabellarias
+            ZeilennummerAlsSpalteAnzeigenToolStripMenuItem.Checked = My.Settings.Tabellarias
             DateinameAlsSpalteAnzeigenToolStripMenuItem.Checked = My.Settings.DateinameAlsSpalteAnzeigen
             chkIncludeSubfolders.Checked = (My.Settings.chkIncludeSubfolders = CStr(True))
         Catch ex As Exception

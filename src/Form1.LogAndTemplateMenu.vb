@@ -3,9 +3,7 @@ Imports System.IO
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    'Wird vom Windows Form-Designer benötigt.
-
-    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles chkIncludeSubfolders.CheckedChanged
+    Private Sub chkIncludeSubfolders_CheckedChanged(sender As Object, e As EventArgs) Handles chkIncludeSubfolders.CheckedChanged
         ' The setting is stored as a string, so it holds "True" or "False" and is saved at once so
         ' it survives a restart.
         My.Settings.chkIncludeSubfolders = CStr(chkIncludeSubfolders.Checked)

@@ -144,7 +144,7 @@ Partial Public Class Form1
     End Function
 
     ' =========================
-    ' Finale SmartOCR-Logik
+    ' SmartOCR-Logik
     ' =========================
     Private Function OcrFieldRawSmart(source As Bitmap, rect As Rectangle, tessPath As String, field As FieldDefinition) As String
         ' A missing source returns Nothing, while a run without a result returns an empty string,

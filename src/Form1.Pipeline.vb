@@ -152,7 +152,7 @@ Partial Public Class Form1
                 DataGridView1.Columns("__FileName").HeaderText = "Datei"
             End If
             If DataGridView1.Columns.Contains("__RowId") Then
-                DataGridView1.Columns("__RowId").Visible = TabellariasToolStripMenuItem.Checked
+                DataGridView1.Columns("__RowId").Visible = ZeilennummerAlsSpalteAnzeigenToolStripMenuItem.Checked
                 DataGridView1.Columns("__RowId").HeaderText = "ID"
             End If
 

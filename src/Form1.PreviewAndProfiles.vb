@@ -82,7 +82,7 @@ Partial Public Class Form1
     Private Sub ShowFieldPreviews(filePath As String)
         If previewBoxes.Count = 0 Then Return
 
-        Using bmp = Module1.LoadImage(filePath)
+        Using bmp = file_helpers.LoadImage(filePath)
             ' Crops are shifted by the offset found from the reference anchor. With no anchor,
             ' Nothing is passed.
             Dim docOffset = ComputeDocumentOffset(bmp, currentReferenceAnchor?.Clone())
@@ -109,7 +109,7 @@ Partial Public Class Form1
                 Dim r = ApplyOffsetToRectangle(field.ToRectangle(), docOffset)
                 ' Wichtig: Die PictureBox bekommt ein unabhängiges Bitmap.
                 ' So bleibt die Kachel auch nach dem Freigeben von bmp gültig.
-                Using crop = Module1.GetCropBitmap(bmp, r)
+                Using crop = file_helpers.GetCropBitmap(bmp, r)
                     pic.Image = New Bitmap(crop)
                 End Using
             Next
@@ -617,10 +617,10 @@ Partial Public Class Form1
             If Not Directory.Exists(fieldImageFolder) Then Directory.CreateDirectory(fieldImageFolder)
 
             Dim r = ApplyOffsetToRectangle(field.ToRectangle(), docOffset)
-            Using crop = Module1.GetCropBitmap(source, r)
+            Using crop = file_helpers.GetCropBitmap(source, r)
                 ' ExportOrder is padded to two digits, so 3 gives "03__Name__format.png" and 100
                 ' gives "100__…".
-                Dim fileName As String = $"{field.ExportOrder:00}__{Module1.SanitizeFileName(field.Name)}__{Module1.SanitizeFileName(field.FormatName)}.png"
+                Dim fileName As String = $"{field.ExportOrder:00}__{file_helpers.SanitizeFileName(field.Name)}__{file_helpers.SanitizeFileName(field.FormatName)}.png"
                 crop.Save(Path.Combine(fieldImageFolder, fileName), Imaging.ImageFormat.Png)
             End Using
         Catch

@@ -69,10 +69,10 @@ Module MetadataHelper
             If idx < 0 Then Return ""
             ' The value is the text from the first "(" after the key up to the next ")". If either
             ' bracket is missing, "" is returned.
-            Dim startBraket = content.IndexOf("(", idx)
-            Dim endBraket = content.IndexOf(")", startBraket + 1)
-            If startBraket >= 0 AndAlso endBraket > startBraket Then
-                Return content.Substring(startBraket + 1, endBraket - startBraket - 1)
+            Dim startBracket = content.IndexOf("(", idx)
+            Dim endBracket = content.IndexOf(")", startBracket + 1)
+            If startBracket >= 0 AndAlso endBracket > startBracket Then
+                Return content.Substring(startBracket + 1, endBracket - startBracket - 1)
             End If
         Catch : End Try
         Return ""

@@ -35,8 +35,8 @@ Partial Class frmRectEditor
         Me.FeldToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.NeuHinzufügenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FeldLöschenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem3 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.NachObenVerschiebenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.NachUntenVerschiebenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnDrawRect = New System.Windows.Forms.Button()
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.Label1 = New System.Windows.Forms.Label()
@@ -193,7 +193,7 @@ Partial Class frmRectEditor
         'ContextMenuStrip_lstFields1
         '
         Me.ContextMenuStrip_lstFields1.ImageScalingSize = New System.Drawing.Size(24, 24)
-        Me.ContextMenuStrip_lstFields1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FeldToolStripMenuItem, Me.ToolStripMenuItem2, Me.ToolStripMenuItem3})
+        Me.ContextMenuStrip_lstFields1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FeldToolStripMenuItem, Me.NachObenVerschiebenToolStripMenuItem, Me.NachUntenVerschiebenToolStripMenuItem})
         Me.ContextMenuStrip_lstFields1.Name = "ContextMenuStrip_lstFields1"
         Me.ContextMenuStrip_lstFields1.Size = New System.Drawing.Size(284, 100)
         '
@@ -216,17 +216,17 @@ Partial Class frmRectEditor
         Me.FeldLöschenToolStripMenuItem.Size = New System.Drawing.Size(269, 34)
         Me.FeldLöschenToolStripMenuItem.Text = "🗑️ Feld löschen"
         '
-        'ToolStripMenuItem2
+        'NachObenVerschiebenToolStripMenuItem
         '
-        Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
-        Me.ToolStripMenuItem2.Size = New System.Drawing.Size(283, 32)
-        Me.ToolStripMenuItem2.Text = "↑ nach oben verschieben"
+        Me.NachObenVerschiebenToolStripMenuItem.Name = "NachObenVerschiebenToolStripMenuItem"
+        Me.NachObenVerschiebenToolStripMenuItem.Size = New System.Drawing.Size(283, 32)
+        Me.NachObenVerschiebenToolStripMenuItem.Text = "↑ nach oben verschieben"
         '
-        'ToolStripMenuItem3
+        'NachUntenVerschiebenToolStripMenuItem
         '
-        Me.ToolStripMenuItem3.Name = "ToolStripMenuItem3"
-        Me.ToolStripMenuItem3.Size = New System.Drawing.Size(283, 32)
-        Me.ToolStripMenuItem3.Text = "↓ nach unten verschieben"
+        Me.NachUntenVerschiebenToolStripMenuItem.Name = "NachUntenVerschiebenToolStripMenuItem"
+        Me.NachUntenVerschiebenToolStripMenuItem.Size = New System.Drawing.Size(283, 32)
+        Me.NachUntenVerschiebenToolStripMenuItem.Text = "↓ nach unten verschieben"
         '
         'btnDrawRect
         '
@@ -962,8 +962,8 @@ Partial Class frmRectEditor
     Friend WithEvents grpMetadataSelection As GroupBox
     Friend WithEvents cmbMetadataKeyEditor As ComboBox
     Friend WithEvents ContextMenuStrip_lstFields1 As ContextMenuStrip
-    Friend WithEvents ToolStripMenuItem2 As ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem3 As ToolStripMenuItem
+    Friend WithEvents NachObenVerschiebenToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents NachUntenVerschiebenToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents FeldToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents NeuHinzufügenToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents FeldLöschenToolStripMenuItem As ToolStripMenuItem

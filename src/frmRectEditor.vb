@@ -1103,11 +1103,11 @@ Public Class frmRectEditor
         End Using
     End Sub
 
-    Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem2.Click
+    Private Sub NachObenVerschiebenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NachObenVerschiebenToolStripMenuItem.Click
         MoveSelectedField(-1)
     End Sub
 
-    Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem3.Click
+    Private Sub NachUntenVerschiebenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NachUntenVerschiebenToolStripMenuItem.Click
         MoveSelectedField(1)
     End Sub
 

@@ -34,11 +34,11 @@ Partial Class frmScanSettings
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.btnOK = New System.Windows.Forms.Button()
         Me.btnCancel = New System.Windows.Forms.Button()
-        Me.NumericUpDown1 = New System.Windows.Forms.NumericUpDown()
+        Me.nudMaxPages = New System.Windows.Forms.NumericUpDown()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Label3 = New System.Windows.Forms.Label()
-        CType(Me.NumericUpDown1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.nudMaxPages, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'cmbScanner
@@ -132,13 +132,13 @@ Partial Class frmScanSettings
         Me.btnCancel.Text = "&Abbruch"
         Me.btnCancel.UseVisualStyleBackColor = False
         '
-        'NumericUpDown1
+        'nudMaxPages
         '
-        Me.NumericUpDown1.Location = New System.Drawing.Point(443, 153)
-        Me.NumericUpDown1.Name = "NumericUpDown1"
-        Me.NumericUpDown1.Size = New System.Drawing.Size(66, 26)
-        Me.NumericUpDown1.TabIndex = 9
-        Me.NumericUpDown1.Value = New Decimal(New Integer() {100, 0, 0, 0})
+        Me.nudMaxPages.Location = New System.Drawing.Point(443, 153)
+        Me.nudMaxPages.Name = "nudMaxPages"
+        Me.nudMaxPages.Size = New System.Drawing.Size(66, 26)
+        Me.nudMaxPages.TabIndex = 9
+        Me.nudMaxPages.Value = New Decimal(New Integer() {100, 0, 0, 0})
         '
         'Label1
         '
@@ -175,7 +175,7 @@ Partial Class frmScanSettings
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.NumericUpDown1)
+        Me.Controls.Add(Me.nudMaxPages)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.btnBrowseScanFolder)
@@ -191,7 +191,7 @@ Partial Class frmScanSettings
         Me.MinimizeBox = False
         Me.Name = "frmScanSettings"
         Me.Text = "Scanner"
-        CType(Me.NumericUpDown1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.nudMaxPages, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -207,7 +207,7 @@ Partial Class frmScanSettings
     Friend WithEvents ToolTip1 As ToolTip
     Friend WithEvents btnOK As Button
     Friend WithEvents btnCancel As Button
-    Friend WithEvents NumericUpDown1 As NumericUpDown
+    Friend WithEvents nudMaxPages As NumericUpDown
     Friend WithEvents Label1 As Label
     Friend WithEvents Label2 As Label
     Friend WithEvents Label3 As Label

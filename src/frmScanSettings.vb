@@ -104,7 +104,7 @@ Public Class frmScanSettings
         Dim dpi As Integer = 300
         Integer.TryParse(cmbDpi.Text, dpi)
         req.ResolutionDpi = dpi
-        req.MaxPages = CInt(NumericUpDown1.Value)
+        req.MaxPages = CInt(nudMaxPages.Value)
 
         req.ColorMode = cmbColorMode.Text
         req.OutputFolder = txtScanOutputFolder.Text.Trim()

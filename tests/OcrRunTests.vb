@@ -17,7 +17,7 @@ Public Class OcrRunTests
                 form.txtCSV_export_Folder.Text = exportFile
                 form.chkSmartOcrRetry.Checked = True
                 form.chkSaveFieldImages.Checked = True
-                form.TabellariasToolStripMenuItem.PerformClick()
+                form.ZeilennummerAlsSpalteAnzeigenToolStripMenuItem.PerformClick()
 
                 Dim shown = AnswerDialogs(Sub() form.btnStart.PerformClick(), DialogResult.OK)
 

@@ -39,7 +39,7 @@ Public Class PdfTests
                 Assert.Equal({"bild.png", "drei_seiten.pdf", "drei_seiten.pdf", "drei_seiten.pdf"}, pages.Select(Function(p) p.FileName))
                 Assert.Equal({0, 1, 2}, pages.Skip(1).Select(Function(p) p.SelectedPageIndex.Value))
                 For Each item In pages.Skip(1)
-                    Using bmp = Module1.LoadImage(item.FilePath, item.SelectedPageIndex.Value)
+                    Using bmp = file_helpers.LoadImage(item.FilePath, item.SelectedPageIndex.Value)
                         Assert.Equal(New Size(2480, 3508), bmp.Size)
                         For pageNumber = 1 To 3
                             Assert.Equal(pageNumber = item.SelectedPageIndex.Value + 1, HasSquareOfPage(bmp, pageNumber))
@@ -56,8 +56,8 @@ Public Class PdfTests
             Dim fake = Path.Combine(NewTempFolder(), "kaputt.pdf")
             File.WriteAllText(fake, "kein PDF")
 
-            Assert.Equal(0, Module1.GetPdfPageCountSafe(fake))
-            Assert.Null(Module1.LoadImage(fake, 0))
+            Assert.Equal(0, file_helpers.GetPdfPageCountSafe(fake))
+            Assert.Null(file_helpers.LoadImage(fake, 0))
             Dim items = CallPrivate(form, "ExpandProcessingItemsDefault", CallPrivate(form, "BuildInitialProcessingItems", New List(Of String) From {fake}, ""))
             Dim rows = CType(CallPrivate(form, "ProcessItemsInBackground", items, TessDataFolder(), New Progress(Of ScanProgressInfo)(), Threading.CancellationToken.None), List(Of Object()))
 

@@ -80,7 +80,7 @@ Public Class ProfileTests
 
             File.WriteAllText(Path.Combine(ProfilesFolder, "umbenannt.json"),
                               JsonSerializer.Serialize(New RectProfileItem With {.ProfileName = "umbenannt", .Fields = New List(Of FieldDefinition) From {New FieldDefinition With {.Name = "Betrag"}}}))
-            AnswerDialogs(Sub() form.Button1.PerformClick(),
+            AnswerDialogs(Sub() form.btnProfileManager.PerformClick(),
                           New Func(Of Form, DialogResult)(Function(dialog)
                                                               Dim manager = CType(dialog, frmProfileManager)
                                                               manager.cmbProfiles.Text = "umbenannt"

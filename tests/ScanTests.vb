@@ -42,7 +42,7 @@ Public Class ScanTests
                 Using dialog As New frmScanSettings()
                     dialog.Show()
                     Assert.Equal(1, dialog.cmbScanner.Items.Count)
-                    dialog.NumericUpDown1.Value = 2
+                    dialog.nudMaxPages.Value = 2
                     Dim request = dialog.GetRequest()
                     request.OutputFolder = Path.Combine(NewTempFolder(), "scans")
 

@@ -35,14 +35,14 @@ Public Class ViewTests
     <Fact>
     Public Sub View_menu_and_subfolder_choices_are_kept_for_the_next_start()
         Using form = StartMainWindow()
-            form.TabellariasToolStripMenuItem.PerformClick()
+            form.ZeilennummerAlsSpalteAnzeigenToolStripMenuItem.PerformClick()
             form.DateinameAlsSpalteAnzeigenToolStripMenuItem.PerformClick()
             form.chkIncludeSubfolders.Checked = True
             Assert.True(Settings.Tabellarias AndAlso Settings.DateinameAlsSpalteAnzeigen)
         End Using
         Using form As New Form1()
             form.Show()
-            Assert.True(form.TabellariasToolStripMenuItem.Checked AndAlso form.DateinameAlsSpalteAnzeigenToolStripMenuItem.Checked)
+            Assert.True(form.ZeilennummerAlsSpalteAnzeigenToolStripMenuItem.Checked AndAlso form.DateinameAlsSpalteAnzeigenToolStripMenuItem.Checked)
             Assert.True(form.chkIncludeSubfolders.Checked)
         End Using
     End Sub

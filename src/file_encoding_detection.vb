@@ -4,7 +4,7 @@ Option Explicit On
 Imports System.IO
 Imports System.Text
 
-Module filees_detection
+Module file_encoding_detection
 
     ''' <summary>
     ''' Picks the encoding from a byte order mark. Files without one are read as UTF-8, including

@@ -5,7 +5,7 @@ Imports System.Text.RegularExpressions
 Imports Tesseract
 Imports PdfiumViewer
 
-Module Module1
+Module file_helpers
     ''' <summary>
     ''' Keys are compared case-insensitively, so paths differing only in case share one entry.
     ''' </summary>
