@@ -848,7 +848,8 @@ Public Class frmRectEditor
             ' The anchor gets a PNG snapshot of the field area from the preview bitmap, together
             ' with its position. Any failure while cropping or encoding leaves the previous
             ' ReferenceAnchor unchanged and is reported.
-            Using referenceBmp = New Bitmap(GetCropBitmap(picPagePreview.PreviewBitmap, selectedField.ToRectangle()))
+            Using crop = GetCropBitmap(picPagePreview.PreviewBitmap, selectedField.ToRectangle()),
+                  referenceBmp = New Bitmap(crop)
                 ' This replaces any previous anchor completely and enables it immediately.
                 ReferenceAnchor = New ReferenceAnchorDefinition() With {
                 .IsEnabled = True,
